@@ -1,5 +1,6 @@
 Imports SpiceLogic.HtmlEditorControl
 Imports SpiceLogic.HtmlEditorControl.Domain.BOs
+Namespace WinFormHtmlEditor
 
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
@@ -779,3 +780,4 @@ Partial Class HtmlEditor
     Friend WithEvents TsOrderedList As System.Windows.Forms.ToolStripButton
 
 End Class
+End Namespace

@@ -3,6 +3,7 @@ Imports SpiceLogic.HtmlEditorControl.Domain.BOs
 Imports SpiceLogic.WinHTMLEditor
 Imports SpiceLogic.WinHTMLEditor.WinForm
 Imports System.Drawing
+Namespace WinFormHtmlEditor
 
 ''' <summary>
 ''' Wraps the HTML editor with its own toolbar. The editor's built-in toolbars are hidden in the
@@ -241,3 +242,4 @@ Public Class HtmlEditor
         Me.Wysiwyg.Formatting.RemoveFormatFromSelection()
     End Sub
 End Class
+End Namespace

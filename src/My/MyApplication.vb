@@ -12,7 +12,20 @@ Namespace My
         Private Const DBVersion As Decimal = 1.001D
         Private CurrentVersion As Decimal
 
+        ''' <summary>
+        ''' Keeps the version stored for this program, 0 in a new database.
+        ''' </summary>
+        Private Sub ConnectingToDb(Version As Decimal)
+            CurrentVersion = Version
+        End Sub
+
+        ''' <summary>
+        ''' Creates the web tables as they stood at 1.000, in the current company's schema; the
+        ''' upgrade then brings them to the current version.
+        ''' </summary>
         Private Sub CreateMainTables(Command As Common.DbCommand, StatusControl As Windows.Forms.Control, ProgressBar As ProgressBar)
+            Command.CommandText = My.Resources.CreateTables.Replace("EMP001", MGS.Data.GlobalCompoments.Preferences.CurrentSchema)
+            Command.ExecuteNonQuery()
         End Sub
 
         ''' <summary>
@@ -104,7 +117,7 @@ Namespace My
             AddHandler DataTools.CreateMainTables, AddressOf CreateMainTables
             AddHandler DataTools.UpgradeDataBase, AddressOf UpgradeDataBase
 
-            Injection.RegisterType(GetType(Articulos.FrmArticulos), GetType(Milevel.WebLink.FrmArticulos))
+            Injection.RegisterType(GetType(MGS.Windows.Maestros.Articulos.FrmArticulos), GetType(Milevel.WebLink.FrmArticulos))
             Injection.RegisterType(GetType(TPV.FrmTickets), GetType(Milevel.WebLink.FrmTickets))
 
             ' Startup is cancelled when initialization returns False.

@@ -34,7 +34,11 @@ Namespace Utils
         Private ImageSerializer As XmlSerializer
         Private PriceSerializer As XmlSerializer
         Private StockSerializer As XmlSerializer
-        Private Const MainUrl As String = "https://www.shop.example/api/"
+        Private ReadOnly Property MainUrl As String
+            Get
+                Return My.Settings.MainUrl
+            End Get
+        End Property
         Private Const Token As String = "YOUR_API_TOKEN" 'WebService prestashop
         Private Const ApiGetProducts As String = "products?filter[active]="
         Private Const ApiGetPrices As String = "specific_prices?display=[id,id_product,id_group]"
