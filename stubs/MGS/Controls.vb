@@ -216,8 +216,9 @@ Namespace Mabo.WinForms
             ''' <summary>Shows Form in a new tab; closing the form closes its tab.</summary>
             Public Sub Add(Form As Form)
                 Dim Tab As New Tab(Form)
-                Owner.Controls.Add(Tab)
-                AddHandler Form.FormClosed, Sub() Owner.Controls.Remove(Tab)
+                Dim Pages = CType(Owner, TabControl).TabPages
+                Pages.Add(Tab)
+                AddHandler Form.FormClosed, Sub() Pages.Remove(Tab)
                 Form.Show()
                 Tab.Select()
             End Sub

@@ -136,7 +136,7 @@ Namespace MGS.Windows
         Inherits Form
         Protected Friend ReadOnly MnuMaestros As New ToolStripMenuItem("Maestros") With {.Name = "MnuMaestros"}
         Protected Friend ReadOnly MnuTPV As New ToolStripMenuItem("TPV") With {.Name = "MnuTPV"}
-        Public ReadOnly Tabs As New TabWindows With {.Dock = DockStyle.Fill}
+        Public ReadOnly Tabs As New TabWindows With {.Dock = DockStyle.Fill, .TabStop = False}
 
         Public Sub New()
             Text = $"MGS - {CurrentEmpresa?.Nombre}"
