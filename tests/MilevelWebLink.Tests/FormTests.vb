@@ -25,15 +25,6 @@ Public Class FormTests
         Assert.True(Start(Db))
     End Sub
 
-    ''' <summary>Opens the main window and clicks Menu → Item; returns the form of the new tab.</summary>
-    Friend Shared Function Open(Of T As Form)(Menu As String, Item As String) As T
-        Dim Main As New FrmInicio
-        Main.Show()
-        Dim Entry = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = Menu).DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = Item)
-        Entry.PerformClick()
-        Return CType(CType(Main.Tabs.SelectedTab, Mabo.WinForms.TabWindows.Tab).Form, T)
-    End Function
-
     Private Shared Function Code(Frm As FrmWebArt, Text As String) As Boolean
         Frm.TxtCodigo.Text = Text
         Return Frm.TxtCodigo.Validar()
@@ -42,7 +33,7 @@ Public Class FormTests
     <Fact>
     Public Sub ArticulosWeb_CodeBoxRules_ThenMasterDataShown()
         UI.Run(Sub()
-                   Dim Frm = Open(Of FrmWebArt)("Maestros", "Artículos Web")
+                   Dim Frm = UI.Open(Of FrmWebArt)("Maestros", "Artículos Web")
                    Dim First = UI.Dialogs.Count
                    Assert.False(Code(Frm, ""))
                    Assert.False(Code(Frm, "12."))
@@ -76,7 +67,7 @@ Public Class FormTests
     <Fact>
     Public Sub ArticulosWeb_EditSave_RefusesEmptyAndDuplicateLinks_ThenLoadsAgain()
         UI.Run(Sub()
-                   Dim Frm = Open(Of FrmWebArt)("Maestros", "Artículos Web")
+                   Dim Frm = UI.Open(Of FrmWebArt)("Maestros", "Artículos Web")
                    Assert.True(Code(Frm, "123"))
                    Frm.TxtNombreWeb.Text = "Mesa Nórdica"
                    Assert.Equal("mesa-nordica", Frm.TxtLink.Text)
@@ -111,7 +102,7 @@ Public Class FormTests
     <Fact>
     Public Sub ArticulosWeb_LabelsCollapseAndRestoreTheEditors()
         UI.Run(Sub()
-                   Dim Frm = Open(Of FrmWebArt)("Maestros", "Artículos Web")
+                   Dim Frm = UI.Open(Of FrmWebArt)("Maestros", "Artículos Web")
                    Dim Heights = Function() $"{Frm.MainLayout.RowStyles(4).Height}/{Frm.MainLayout.RowStyles(6).Height}"
                    Dim ClickLabel = Sub(Lbl As Label) GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Lbl, {EventArgs.Empty})
                    ClickLabel(Frm.LblCabecera)
@@ -129,7 +120,7 @@ Public Class FormTests
     <Fact>
     Public Sub ArticulosWeb_F8_OpensTheArticleForm_InATab()
         UI.Run(Sub()
-                   Dim Frm = Open(Of FrmWebArt)("Maestros", "Artículos Web")
+                   Dim Frm = UI.Open(Of FrmWebArt)("Maestros", "Artículos Web")
                    Assert.True(Code(Frm, "123"))
                    Dim Key As New Message
                    GetType(FrmWebArt).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Frm, {Key, Keys.F8})
@@ -145,7 +136,7 @@ Public Class FormTests
     <Fact>
     Public Sub Articulos_WebLinkButton_OnlyForWebArticles_OpensArticulosWeb()
         UI.Run(Sub()
-                   Dim Frm = Open(Of Milevel.WebLink.FrmArticulos)("Maestros", "Artículos")
+                   Dim Frm = UI.Open(Of Milevel.WebLink.FrmArticulos)("Maestros", "Artículos")
                    Dim WebLink = Frm.MainStrip.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = "WebLink")
                    Frm.IDTextBox.Text = "124"
                    Assert.True(Frm.IDTextBox.Validar())
@@ -166,7 +157,7 @@ Public Class FormTests
     <Fact>
     Public Sub Tickets_AfterASave_TheFormIsEmpty()
         UI.Run(Sub()
-                   Dim Frm = Open(Of Milevel.WebLink.FrmTickets)("TPV", "Tickets")
+                   Dim Frm = UI.Open(Of Milevel.WebLink.FrmTickets)("TPV", "Tickets")
                    Frm.TxtArticulo.Text = "000123"
                    Frm.TxtCantidad.Value = 2
                    Frm.CmdSave.PerformClick()

@@ -68,6 +68,20 @@ Public Module UI
         Next
     End Sub
 
+    ''' <summary>Opens the main window and clicks Menu → Item; returns the form of the new tab.</summary>
+    Public Function Open(Of T As Form)(Menu As String, Item As String) As T
+        Dim Main As New Global.Milevel.WebLink.FrmInicio
+        Main.Show()
+        Dim Entry = Main.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = Menu).DropDownItems.Cast(Of ToolStripItem).First(Function(i) i.Text = Item)
+        Entry.PerformClick()
+        Return CType(CType(Main.Tabs.SelectedTab, Mabo.WinForms.TabWindows.Tab).Form, T)
+    End Function
+
+    ''' <summary>Every control of type T inside Parent.</summary>
+    Public Function All(Of T As Control)(Parent As Control) As IEnumerable(Of T)
+        Return Parent.Controls.Cast(Of Control).SelectMany(Function(c) All(Of T)(c).Concat(If(TypeOf c Is T, {CType(c, T)}, {}))).ToList()
+    End Function
+
     ''' <summary>Finds a control by name anywhere inside Parent.</summary>
     Public Function Find(Of T As Control)(Parent As Control, Name As String) As T
         Return Parent.Controls.Find(Name, True).OfType(Of T).First()
