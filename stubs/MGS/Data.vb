@@ -281,12 +281,9 @@ Namespace MGS.Data.GlobalCompoments
         Public Property ID As String
         Public Property Nombre As String
         Public Property CdArChars As Integer
-        Public Property DecimalesVenta As Integer
-        Public Property DecimalesUnidades As Integer
     End Class
 
     Public Class Usuario
-        Public Property Nombre As String = Environment.UserName
         Public Property TabNavigation As Boolean = True
     End Class
 

@@ -150,6 +150,7 @@ Namespace Mabo.Data
             Controls.Add(Filters)
             Controls.Add(CmdAccept)
             AcceptButton = CmdSearch
+            ActiveControl = FilterControls.FirstOrDefault()
         End Sub
 
         Public Sub RunSearch()

@@ -9,9 +9,9 @@ Namespace MGS.Data.Maestros.Articulos
     Friend Module HostSchema
         ''' <summary>The host's own tables; EMP001 is replaced by each company's schema.</summary>
         Friend Const MainTables As String = "CREATE SCHEMA Main;
-CREATE TABLE Main.Empresas (ID nvarchar(3) NOT NULL PRIMARY KEY, Nombre nvarchar(100) NOT NULL, CdArChars int NOT NULL, DecimalesVenta int NOT NULL, DecimalesUnidades int NOT NULL);
+CREATE TABLE Main.Empresas (ID nvarchar(3) NOT NULL PRIMARY KEY, Nombre nvarchar(100) NOT NULL, CdArChars int NOT NULL);
 CREATE TABLE Main.DBV (Version decimal(6,3) NOT NULL, Revision nvarchar(8) NULL, AppID nvarchar(20) NOT NULL);
-INSERT INTO Main.Empresas VALUES ('001', 'Empresa de ejemplo', 6, 2, 3);"
+INSERT INTO Main.Empresas VALUES ('001', 'Empresa de ejemplo', 6);"
 
         Friend Const CompanyTables As String = "CREATE SCHEMA EMP001;
 CREATE TABLE EMP001.Familias (ID nvarchar(6) NOT NULL PRIMARY KEY, Nombre nvarchar(40) NOT NULL);
@@ -102,35 +102,40 @@ INSERT INTO EMP001.Tarifas VALUES ('02', 'Profesional', 1);"
         End Sub
     End Class
 
-    Public Class Familias
+    ''' <summary>A host table of codes with their names.</summary>
+    Public Class NameTable
         Inherits MGS.Data.Common.DataTable
-        Public Sub New()
-            TableName = "Familias"
+        Protected Sub New(TableName As String)
+            Me.TableName = TableName
             FieldCollection.AddText("Nombre", 40)
+        End Sub
+    End Class
+
+    Public Class Familias
+        Inherits NameTable
+        Public Sub New()
+            MyBase.New("Familias")
         End Sub
     End Class
 
     Public Class SubFamilias
-        Inherits MGS.Data.Common.DataTable
+        Inherits NameTable
         Public Sub New()
-            TableName = "SubFamilias"
-            FieldCollection.AddText("Nombre", 40)
+            MyBase.New("SubFamilias")
         End Sub
     End Class
 
     Public Class TiposArticulo
-        Inherits MGS.Data.Common.DataTable
+        Inherits NameTable
         Public Sub New()
-            TableName = "TiposArticulo"
-            FieldCollection.AddText("Nombre", 40)
+            MyBase.New("TiposArticulo")
         End Sub
     End Class
 
     Public Class Marcas
-        Inherits MGS.Data.Common.DataTable
+        Inherits NameTable
         Public Sub New()
-            TableName = "Marcas"
-            FieldCollection.AddText("Nombre", 40)
+            MyBase.New("Marcas")
         End Sub
     End Class
 

@@ -32,10 +32,10 @@ Namespace MGS.Windows.Tools
                     Trans.Commit()
                 End If
                 Dim Empresas As New List(Of Empresa)
-                Cmd.CommandText = "SELECT ID, Nombre, CdArChars, DecimalesVenta, DecimalesUnidades FROM Main.Empresas ORDER BY ID"
+                Cmd.CommandText = "SELECT ID, Nombre, CdArChars FROM Main.Empresas ORDER BY ID"
                 Using RD = Cmd.ExecuteReader()
                     Do While RD.Read()
-                        Empresas.Add(New Empresa With {.ID = RD("ID"), .Nombre = RD("Nombre"), .CdArChars = RD("CdArChars"), .DecimalesVenta = RD("DecimalesVenta"), .DecimalesUnidades = RD("DecimalesUnidades")})
+                        Empresas.Add(New Empresa With {.ID = RD("ID"), .Nombre = RD("Nombre"), .CdArChars = RD("CdArChars")})
                     Loop
                 End Using
                 CurrentConection = Cnn

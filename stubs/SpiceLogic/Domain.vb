@@ -33,7 +33,7 @@ Namespace SpiceLogic.HtmlEditorControl.Domain.BOs
         Public Property CustomDOCTYPE As String
         Public Property EnterKeyResponse As EnteryKeyResponses
         Public Property FooterTagNavigatorFont As Font
-        Public Property FooterTagNavigatorTextColor As Color = Color.Teal
+        Public Property FooterTagNavigatorTextColor As Color
         Public ReadOnly Property FTPSettingsForRemoteResources As New FTPSettings
 
         Public Class FTPSettings
@@ -130,14 +130,13 @@ Namespace SpiceLogic.HtmlEditorControl
     ''' <summary>The formatting around the selection, read from the tags that enclose it.</summary>
     Public Class EditorStateQuery
         Private ReadOnly Src As Func(Of HtmlSource)
-        Private Shared ReadOnly FontSizes As String() = {"8pt", "10pt", "12pt", "14pt", "18pt", "24pt", "36pt"}
 
         Friend Sub New(src As Func(Of HtmlSource))
             Me.Src = src
         End Sub
 
-        Private Function Style(prop As String, Optional fontAttr As String = Nothing) As String
-            Return Src().Find(Function(t, n) If(HtmlSource.GetStyle(t, prop), If(n = "font" AndAlso fontAttr IsNot Nothing, HtmlSource.GetAttr(t, fontAttr), Nothing)))
+        Private Function Style(prop As String) As String
+            Return Src().Find(Function(t, n) HtmlSource.GetStyle(t, prop))
         End Function
 
         Private Shared Function ToColor(v As String, otherwise As Color) As Color
@@ -150,22 +149,20 @@ Namespace SpiceLogic.HtmlEditorControl
         End Function
 
         Private Function Alignment() As String
-            Return Src().Find(Function(t, n) If(HtmlSource.GetStyle(t, "text-align"), HtmlSource.GetAttr(t, "align")))?.ToLowerInvariant()
+            Return Style("text-align")?.ToLowerInvariant()
         End Function
 
         Public Function GetActiveFontFamilyName() As String
-            Return If(Style("font-family", "face"), "Times New Roman").Split(","c)(0).Trim(" "c, """"c, "'"c)
+            Return If(Style("font-family"), "Times New Roman").Split(","c)(0).Trim(" "c, """"c, "'"c)
         End Function
         Public Function GetActiveFontSize() As String
-            Dim v = Style("font-size", "size"), n As Integer
-            If Integer.TryParse(v, n) AndAlso n >= 1 AndAlso n <= 7 Then Return FontSizes(n - 1)
-            Return If(v, "12pt")
+            Return If(Style("font-size"), "12pt")
         End Function
         Public Function GetActiveHighlightColor() As Color
-            Return ToColor(If(Style("background-color"), Style("background")), Color.White)
+            Return ToColor(Style("background-color"), Color.White)
         End Function
         Public Function GetActiveForeColor() As Color
-            Return ToColor(Style("color", "color"), Color.Black)
+            Return ToColor(Style("color"), Color.Black)
         End Function
         Public Function IsBold() As Boolean
             Return Src().Has("b", "strong")

@@ -10,21 +10,22 @@ Namespace SpiceLogic.HtmlEditorControl
     End Class
 
     Friend Class HtmlSource
-        Private Shared ReadOnly TagRx As New Regex("<!--[\s\S]*?-->|<(/?)([A-Za-z][A-Za-z0-9]*)((?:[^>""']|""[^""]*""|'[^']*')*)>")
+        Private Const Tag = "<!--[\s\S]*?-->|<(/?)([A-Za-z][A-Za-z0-9]*)((?:[^>""']|""[^""]*""|'[^']*')*)>"
+        Private Shared ReadOnly TagRx As New Regex(Tag), LeadRx As New Regex("^(?:\s|" & Tag & ")*"),
+            TrailRx As New Regex("(?:\s|" & Tag & ")*$", RegexOptions.RightToLeft)
         Private Shared ReadOnly InlineRx As New Regex("</?(b|strong|i|em|u|s|strike|del|font|span|sub|sup|big|small)\b[^>]*>", RegexOptions.IgnoreCase)
         Private Shared ReadOnly Voids As String() = {"area", "base", "br", "col", "embed", "hr", "img", "input", "link", "meta", "param", "source", "wbr"}
         Public Html As String, A, B As Integer
-        Private ReadOnly Tags As New List(Of Match), Els As New List(Of SourceElement)
+        Private ReadOnly Els As New List(Of SourceElement)
 
         Sub New(html As String, a As Integer, b As Integer)
             Me.Html = html : Me.A = a : Me.B = b : Parse()
         End Sub
 
         Private Sub Parse()
-            Tags.Clear() : Els.Clear()
+            Els.Clear()
             Dim stack As New List(Of SourceElement)
             For Each m As Match In TagRx.Matches(Html)
-                Tags.Add(m)
                 If Not m.Groups(2).Success Then Continue For
                 Dim name = m.Groups(2).Value.ToLowerInvariant()
                 If m.Groups(1).Value = "" Then
@@ -51,21 +52,13 @@ Namespace SpiceLogic.HtmlEditorControl
 
         ''' <summary>[x, y) without the tags and white space at its ends.</summary>
         Private Sub Core(x As Integer, y As Integer, ByRef tx As Integer, ByRef ty As Integer)
-            Do While x < y
-                Dim p = x
-                If Char.IsWhiteSpace(Html(x)) Then x += 1 Else x += If(Tags.FirstOrDefault(Function(t) t.Index = p AndAlso t.Index + t.Length <= y)?.Length, 0)
-                If x = p Then Exit Do
-            Loop
-            Do While y > x
-                Dim p = y
-                If Char.IsWhiteSpace(Html(y - 1)) Then y -= 1 Else y -= If(Tags.FirstOrDefault(Function(t) t.Index + t.Length = p AndAlso t.Index >= x)?.Length, 0)
-                If y = p Then Exit Do
-            Loop
-            tx = x : ty = y
+            Dim t = S(x, y)
+            tx = x + LeadRx.Match(t).Length
+            ty = Math.Max(tx, x + TrailRx.Match(t).Index)
         End Sub
 
         ''' <summary>The elements around the selection's text, outermost first.</summary>
-        Public Function Enclosing() As List(Of SourceElement)
+        Private Function Enclosing() As List(Of SourceElement)
             Dim ta, tb As Integer
             Core(A, B, ta, tb)
             Return Els.Where(Function(e) e.OE <= ta AndAlso e.CS >= tb).ToList()
@@ -90,28 +83,10 @@ Namespace SpiceLogic.HtmlEditorControl
             Return Innermost("ol", "ul")?.Name
         End Function
 
-        ''' <summary>No tag cut by x or y, and no element with only one tag inside [x, y).</summary>
+        ''' <summary>No element with only one tag inside [x, y).</summary>
         Private Function Balanced(x As Integer, y As Integer) As Boolean
-            If Tags.Any(Function(t) (t.Index < x AndAlso x < t.Index + t.Length) OrElse (t.Index < y AndAlso y < t.Index + t.Length)) Then Return False
             Return Els.All(Function(e) (e.OS >= x AndAlso e.OE <= y) = (e.CE > e.CS AndAlso e.CS >= x AndAlso e.CE <= y))
         End Function
-
-        ''' <summary>Widens the selection until it holds whole tags and both tags of every element it touches.</summary>
-        Private Sub Widen()
-            Dim a0, b0 As Integer
-            Do
-                a0 = A : b0 = B
-                For Each t In Tags
-                    If t.Index < A AndAlso A < t.Index + t.Length Then A = t.Index
-                    If t.Index < B AndAlso B < t.Index + t.Length Then B = t.Index + t.Length
-                Next
-                For Each e In Els
-                    Dim openIn = e.OS >= A AndAlso e.OE <= B, closeIn = e.CE > e.CS AndAlso e.CS >= A AndAlso e.CE <= B
-                    If openIn AndAlso Not closeIn Then B = Math.Max(B, e.CE)
-                    If closeIn AndAlso Not openIn Then A = Math.Min(A, e.OS)
-                Next
-            Loop Until A = a0 AndAlso B = b0
-        End Sub
 
         ''' <summary>Replaces [x, y) with t and selects [x + s0, x + s1).</summary>
         Private Sub Replace(x As Integer, y As Integer, t As String, s0 As Integer, s1 As Integer)
@@ -145,7 +120,6 @@ Namespace SpiceLogic.HtmlEditorControl
         ''' <summary>On when an enclosing tag applies it: it is taken off, else the selection is wrapped.
         ''' The same tags inside the selection go either way, so nothing ends up nested twice.</summary>
         Public Sub Toggle(ParamArray names As String())
-            Widen()
             Dim isOn = Innermost(names) IsNot Nothing
             Dim t = Regex.Replace(S(A, B), "</?(" & String.Join("|", names) & ")\b[^>]*>", "", RegexOptions.IgnoreCase)
             Replace(A, B, t, 0, t.Length)
@@ -159,7 +133,6 @@ Namespace SpiceLogic.HtmlEditorControl
 
         ''' <summary>Sets a style on the span that wraps exactly the selection, or wraps it in a new one.</summary>
         Public Sub SetStyle(prop As String, value As String)
-            Widen()
             Dim ta, tb, ea, eb As Integer
             Core(A, B, ta, tb)
             Dim e = Enclosing().LastOrDefault(Function(x)
@@ -170,17 +143,15 @@ Namespace SpiceLogic.HtmlEditorControl
         End Sub
 
         Public Sub Align(value As String)
-            Widen()
             Dim e = Innermost("div", "p", "h1", "h2", "h3", "h4", "h5", "h6")
             If e Is Nothing Then Wrap("<div style=""text-align: " & value & """>", "</div>") Else SetOpenTag(e, WithStyle(OpenTag(e), "text-align", value))
         End Sub
 
         Public Sub Indent()
-            Widen() : Wrap("<blockquote>", "</blockquote>")
+            Wrap("<blockquote>", "</blockquote>")
         End Sub
 
         Public Sub Outdent()
-            Widen()
             Dim e = Innermost("blockquote")
             If e IsNot Nothing Then Unwrap(e)
         End Sub
@@ -188,7 +159,6 @@ Namespace SpiceLogic.HtmlEditorControl
         ''' <summary>Turns the selection into a list (one item per top-level &lt;br&gt;), changes the list's type, or
         ''' turns the list back into lines.</summary>
         Public Sub List(tag As String)
-            Widen()
             Dim e = Innermost("ol", "ul"), t As String
             If e Is Nothing Then
                 Dim items As New List(Of String), from = A
@@ -213,7 +183,6 @@ Namespace SpiceLogic.HtmlEditorControl
 
         ''' <summary>Strips the inline formatting tags inside the selection and those around it.</summary>
         Public Sub RemoveFormat()
-            Widen()
             Dim t = InlineRx.Replace(S(A, B), "")
             Replace(A, B, t, 0, t.Length)
             For i = 1 To 100
@@ -224,7 +193,6 @@ Namespace SpiceLogic.HtmlEditorControl
         End Sub
 
         Public Sub Link(url As String)
-            Widen()
             url = url.Replace("&", "&amp;").Replace("""", "&quot;")
             Dim e = Innermost("a")
             If e IsNot Nothing Then
@@ -249,7 +217,7 @@ Namespace SpiceLogic.HtmlEditorControl
         Private Shared Function SetAttr(tag As String, name As String, value As String) As String
             Dim rx = AttrRx(name), v = " " & name & "=""" & value & """"
             If rx.IsMatch(tag) Then Return rx.Replace(tag, v, 1)
-            Return tag.Insert(tag.Length - If(tag.EndsWith("/>"), 2, 1), v)
+            Return tag.Insert(tag.Length - 1, v)
         End Function
 
         Private Shared Function StyleParts(tag As String) As IEnumerable(Of String())

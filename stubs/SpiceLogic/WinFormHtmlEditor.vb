@@ -12,7 +12,6 @@ Namespace SpiceLogic.WinHTMLEditor.WinForm
 
         Private ReadOnly Box As New TextBox With {.Name = "SourceBox", .Multiline = True, .ScrollBars = ScrollBars.Vertical,
             .HideSelection = False, .AcceptsTab = True, .Dock = DockStyle.Fill}
-        Private ReadOnly TagPath As New ToolStripLabel
         Private ReadOnly Poll As New Timer With {.Interval = 150}
         Private LastStart As Integer = -1, LastLength As Integer = -1, Busy As Boolean
 
@@ -23,7 +22,7 @@ Namespace SpiceLogic.WinHTMLEditor.WinForm
         Public ReadOnly Property SpellCheckOptions As New SpellCheckSettings
         Public ReadOnly Property Toolbar1 As New ToolStrip
         Public ReadOnly Property Toolbar2 As New ToolStrip
-        Public ReadOnly Property ToolbarFooter As New ToolStrip With {.Dock = DockStyle.Bottom}
+        Public ReadOnly Property ToolbarFooter As New ToolStrip
         Public ReadOnly BtnNew, BtnOpen, BtnSave, BtnCut, BtnCopy, BtnPaste, BtnPasteFromMSWord, BtnBold, BtnItalic,
             BtnUnderline, BtnFormatReset, BtnFormatUndo, BtnFormatRedo, BtnPrint, BtnSpellCheck, BtnSearch,
             BtnHighlightColor, BtnFontColor, BtnHyperlink, BtnImage, BtnInsertYouTubeVideo, BtnTable, BtnSymbol,
@@ -37,31 +36,17 @@ Namespace SpiceLogic.WinHTMLEditor.WinForm
         Public Property z__ignore As Boolean
         Public Shadows Property HorizontalScroll As HScrollProperties
         Public Shadows Property VerticalScroll As VScrollProperties
-
         Public Property EditorContextMenuStrip As ContextMenuStrip
-            Get
-                Return Box.ContextMenuStrip
-            End Get
-            Set(value As ContextMenuStrip)
-                Box.ContextMenuStrip = value
-            End Set
-        End Property
 
         Sub New()
             Formatting = New EditorFormatting(Sub(f) Edit(f))
             StateQuery = New EditorStateQuery(AddressOf Source)
             ToolbarItemOverrider = New ToolbarItemOverrider(Me)
-            Toolbar1.Dock = DockStyle.Top : Toolbar2.Dock = DockStyle.Top
-            ToolbarFooter.Items.Add(TagPath)
-            Controls.AddRange({Box, Toolbar2, Toolbar1, ToolbarFooter})
+            Controls.Add(Box)
             ' Mono's TextBox repaints (Invalidated) as soon as code moves the selection; the timer covers the rest.
             AddHandler Box.Invalidated, Sub() Notify(False)
-            AddHandler Box.KeyUp, Sub() Notify(False)
-            AddHandler Box.MouseUp, Sub() Notify(False)
-            AddHandler Box.TextChanged, Sub() Notify(False)
             AddHandler Poll.Tick, Sub() Notify(False)
             Poll.Start()
-            AddHandler BtnHyperlink.Click, AddressOf ToolbarItemOverrider.OnHyperLinkButtonClicked
         End Sub
 
         Public Property BodyHtml As String
@@ -102,9 +87,6 @@ Namespace SpiceLogic.WinHTMLEditor.WinForm
             If Busy OrElse IsDisposed Then Return
             If Not force AndAlso Box.SelectionStart = LastStart AndAlso Box.SelectionLength = LastLength Then Return
             LastStart = Box.SelectionStart : LastLength = Box.SelectionLength
-            TagPath.ForeColor = Options.FooterTagNavigatorTextColor
-            If Options.FooterTagNavigatorFont IsNot Nothing Then TagPath.Font = Options.FooterTagNavigatorFont
-            TagPath.Text = String.Join(" ", Source().Enclosing().Select(Function(e) "<" & e.Name & ">"))
             RaiseEvent SelectionChanged(Me, EventArgs.Empty)
         End Sub
 

@@ -8,16 +8,10 @@ Imports System.Threading
 Module Program
     Function Main(Args As String()) As Integer
         Dim Port = 1433, Pg = "Host=127.0.0.1;Port=5432;Username=postgres;Password=postgres"
-        For I = 0 To Args.Length - 1
-            If Args(I) = "--port" AndAlso I + 1 < Args.Length Then
-                I += 1 : Port = CInt(Args(I))
-            ElseIf Args(I) = "--postgres" AndAlso I + 1 < Args.Length Then
-                I += 1 : Pg = Args(I)
-            ElseIf IsNumeric(Args(I)) Then
-                Port = CInt(Args(I))
-            End If
+        For I = 0 To Args.Length - 2 Step 2
+            If Args(I) = "--port" Then Port = CInt(Args(I + 1))
+            If Args(I) = "--postgres" Then Pg = Args(I + 1)
         Next
-        System.Text.Encoding.RegisterProvider(System.Text.CodePagesEncodingProvider.Instance)
         Dim Listener As New TcpListener(IPAddress.Loopback, Port)
         Listener.Start()
         Console.WriteLine($"SQL Server stand-in listening on 127.0.0.1:{Port}, PostgreSQL: {Pg}")

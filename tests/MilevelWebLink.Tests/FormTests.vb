@@ -6,20 +6,11 @@ Imports MGS.Windows.Components
 ''' holding a few host articles.
 ''' </summary>
 Public Class FormTests
-    Private Shared ReadOnly Db As String = Seeded()
-
-    Private Shared Function Seeded() As String
-        Dim Name = NewDatabase()
-        Assert.True(Start(Name))
-        For Each Insert In {"Familias VALUES ('000001', 'Muebles')", "SubFamilias VALUES ('000002', 'Mesas')", "TiposArticulo VALUES ('000003', 'Roble')", "Marcas VALUES ('000004', 'Acme')",
+    Private Shared ReadOnly Db As String = Seeded("Familias VALUES ('000001', 'Muebles')", "SubFamilias VALUES ('000002', 'Mesas')", "TiposArticulo VALUES ('000003', 'Roble')", "Marcas VALUES ('000004', 'Acme')",
                          "Articulos (ID, Nombre, Familia, SubFamilia, Tipo, Marca, CodBarras, PVP1, PVP2, TipoIva, Dto1, Dto2) VALUES ('000123', 'Mesa de roble', '000001', '000002', '000003', '000004', '8412345678905', 121, 121, 0, 0, 0)",
                          "Articulos (ID, Nombre, PVP1, PVP2, TipoIva, Dto1, Dto2) VALUES ('000124', 'Silla', 10, 10, 0, 0, 0)",
                          "Articulos (ID, Nombre, PVP1, PVP2, TipoIva, Dto1, Dto2) VALUES ('000125', 'Banco', 10, 10, 0, 0, 0)",
-                         "WEB_ART (ID, Nombre, Link, MetaDescription, NoActualizar, Posicion) VALUES ('000125', 'Banco', 'banco', 'Banco', 0, 0)"}
-            Sql(Name, "INSERT INTO EMP001." & Insert)
-        Next
-        Return Name
-    End Function
+                         "WEB_ART (ID, Nombre, Link, MetaDescription, NoActualizar, Posicion) VALUES ('000125', 'Banco', 'banco', 'Banco', 0, 0)")
 
     Public Sub New()
         Assert.True(Start(Db))

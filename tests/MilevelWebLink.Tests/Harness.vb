@@ -98,6 +98,16 @@ Public Module Program
         Return Name
     End Function
 
+    ''' <summary>A new database, started, holding the rows Inserts ("Table (...) VALUES (...)" of EMP001).</summary>
+    Public Function Seeded(ParamArray Inserts() As String) As String
+        Dim Name = NewDatabase()
+        Assert.True(Start(Name))
+        For Each Insert In Inserts
+            Sql(Name, "INSERT INTO EMP001." & Insert)
+        Next
+        Return Name
+    End Function
+
     Public Function Sql(Database As String, Text As String, ParamArray Parameters() As SqlParameter) As Object
         Using Cnn As New SqlConnection(Server & Database), Cmd As New SqlCommand(Text, Cnn)
             Cnn.Open()
@@ -106,15 +116,20 @@ Public Module Program
         End Using
     End Function
 
+    ''' <summary>Points the host at Database, with none of the program's handlers, as in a new process.</summary>
+    Public Sub NewProcess(Database As String, Optional Connection As String = Server)
+        MGS.Data.GlobalCompoments.Preferences.ConnectionString = Connection & Database
+        For Each Name In {"ConnectingToDbEvent", "CreateMainTablesEvent", "UpgradeDataBaseEvent"}
+            GetType(DataTools).GetField(Name, BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
+        Next
+    End Sub
+
     ''' <summary>
     ''' Starts the program on Database as My.Application does, with the handlers of a new process;
     ''' False when start-up is cancelled.
     ''' </summary>
     Public Function Start(Database As String, Optional Connection As String = Server) As Boolean
-        MGS.Data.GlobalCompoments.Preferences.ConnectionString = Connection & Database
-        For Each Name In {"ConnectingToDbEvent", "CreateMainTablesEvent", "UpgradeDataBaseEvent"}
-            GetType(DataTools).GetField(Name, BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
-        Next
+        NewProcess(Database, Connection)
         Return UI.Run(Function()
                           Dim App As New Global.Milevel.WebLink.My.MyApplication
                           Dim e As New StartupEventArgs(New ReadOnlyCollection(Of String)(New String() {}))

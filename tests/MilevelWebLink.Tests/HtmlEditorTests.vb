@@ -4,7 +4,7 @@ Imports Milevel.WebLink.WinFormHtmlEditor
 
 ''' <summary>The HTML editor's toolbar (HtmlEditor, ColorMenu) as FrmWebArt holds it.</summary>
 Public Class HtmlEditorTests
-    Private Shared ReadOnly Db As String = NewDatabase()
+    Private Shared ReadOnly Db As String = Seeded()
 
     Public Sub New()
         Assert.True(Start(Db))

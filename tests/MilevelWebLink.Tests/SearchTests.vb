@@ -4,22 +4,13 @@ Imports Milevel.WebLink
 
 ''' <summary>The host's article search and the web article search (Articulos.OnSearchBegin), from FrmWebArt.</summary>
 Public Class SearchTests
-    Private Shared ReadOnly Db As String = Seeded()
-
-    Private Shared Function Seeded() As String
-        Dim Name = NewDatabase()
-        Assert.True(Start(Name))
-        For Each Insert In {"Familias VALUES ('000001', 'Muebles')", "Familias VALUES ('000002', 'Iluminación')", "SubFamilias VALUES ('000010', 'Mesas')", "SubFamilias VALUES ('000011', 'Lámparas')",
+    Private Shared ReadOnly Db As String = Seeded("Familias VALUES ('000001', 'Muebles')", "Familias VALUES ('000002', 'Iluminación')", "SubFamilias VALUES ('000010', 'Mesas')", "SubFamilias VALUES ('000011', 'Lámparas')",
                             "Articulos (ID, Nombre, Familia, SubFamilia, PVP1, PVP2, TipoIva, Dto1, Dto2) VALUES ('000101', 'Mesa de roble', '000001', '000010', 0, 0, 0, 0, 0)",
                             "Articulos (ID, Nombre, Familia, SubFamilia, PVP1, PVP2, TipoIva, Dto1, Dto2) VALUES ('000102', 'Lámpara de pie', '000002', '000011', 0, 0, 0, 0, 0)",
                             "Articulos (ID, Nombre, Familia, SubFamilia, PVP1, PVP2, TipoIva, Dto1, Dto2) VALUES ('000103', 'Mesa baja', '000001', '000010', 0, 0, 0, 0, 0)",
                             "WEB_ART (ID, Nombre, Link, MetaDescription, NoActualizar, Posicion) VALUES ('000101', 'Mesa nórdica', 'mesa-nordica', '', 0, 0)",
                             "WEB_ART (ID, Nombre, Link, MetaDescription, NoActualizar, Posicion) VALUES ('000102', 'Lámpara Arco', 'lampara-arco', '', 1, 0)",
-                            "WEB_ART (ID, Nombre, Link, MetaDescription, NoActualizar, Posicion) VALUES ('000103', 'Mesita', 'mesita', '', 0, 0)"}
-            Sql(Name, "INSERT INTO EMP001." & Insert)
-        Next
-        Return Name
-    End Function
+                            "WEB_ART (ID, Nombre, Link, MetaDescription, NoActualizar, Posicion) VALUES ('000103', 'Mesita', 'mesita', '', 0, 0)")
 
     Public Sub New()
         Assert.True(Start(Db))

@@ -38,10 +38,7 @@ Public Class StartTests
     Public Sub Database1000_IsUpgraded_AndASecondStartChangesNothing()
         Dim Db = NewDatabase()
         ' The host's own start makes the host tables; the web tables stand as at 1.000.
-        MGS.Data.GlobalCompoments.Preferences.ConnectionString = Server & Db
-        For Each Name In {"ConnectingToDbEvent", "CreateMainTablesEvent", "UpgradeDataBaseEvent"}
-            GetType(MGS.Data.DataTools.DataTools).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
-        Next
+        NewProcess(Db)
         Assert.True(UI.Run(Function() Tools.Initialize("other")))
         Sql(Db, MyResources.CreateTables)
         Sql(Db, "INSERT INTO Main.DBV (Version, Revision, AppID) VALUES (1.000, '20150910', '1433272716')")
