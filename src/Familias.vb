@@ -3,7 +3,7 @@ Imports Mabo.Data
 Imports System.ComponentModel
 
 Public Class Familias
-    Inherits DataTable
+    Inherits MGS.Data.Common.DataTable
 
     Public Sub New()
         ' Family codes are six characters of fixed length; the form's IdTxt also allows 6 and pads
