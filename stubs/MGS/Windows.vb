@@ -57,11 +57,12 @@ Namespace MGS.Windows.Components
             OnDBLoadFields(EventArgs.Empty)
         End Sub
 
-        Private Iterator Function BoundControls(Parent As Control) As IEnumerable(Of IDataBaseControl)
+        ''' <summary>The host's controls inside Parent; only those with a DataBaseField when Bound.</summary>
+        Private Iterator Function BoundControls(Parent As Control, Optional Bound As Boolean = True) As IEnumerable(Of IDataBaseControl)
             For Each Child As Control In Parent.Controls
-                Dim Bound = TryCast(Child, IDataBaseControl)
-                If Bound IsNot Nothing AndAlso Not String.IsNullOrEmpty(Bound.DataBaseField) Then Yield Bound
-                For Each Inner In BoundControls(Child)
+                Dim Host = TryCast(Child, IDataBaseControl)
+                If Host IsNot Nothing AndAlso Not (Bound AndAlso String.IsNullOrEmpty(Host.DataBaseField)) Then Yield Host
+                For Each Inner In BoundControls(Child, Bound)
                     Yield Inner
                 Next
             Next
@@ -79,9 +80,10 @@ Namespace MGS.Windows.Components
             Next
         End Sub
 
+        ''' <summary>Every host control goes back to its field's default; one without a field is emptied.</summary>
         Protected Overridable Sub OnDBClearFields(e As EventArgs)
-            For Each Bound In BoundControls(Me)
-                Bound.DataBaseValue = DB.FieldCollection(Bound.DataBaseField).Default
+            For Each Host In BoundControls(Me, False)
+                Host.DataBaseValue = If(String.IsNullOrEmpty(Host.DataBaseField), Nothing, DB.FieldCollection(Host.DataBaseField).Default)
             Next
         End Sub
 
@@ -101,13 +103,18 @@ Namespace MGS.Windows.Components
             If DB.Found AndAlso DB.Delete() Then ClearForm()
         End Sub
 
+        ''' <summary>Empties the form as it opens, with the cursor in the code box; the boxes emptied are not validated.</summary>
         Public Sub ClearForm()
+            Dim Leaving = ActiveControl
+            Dim Validates = Leaving IsNot Nothing AndAlso Leaving.CausesValidation
+            If Validates AndAlso Leaving IsNot IDTextBox Then Leaving.CausesValidation = False
             DB.Clear()
             LoadedID = Nothing
             IDTextBox.Text = ""
             OnDBClearFields(EventArgs.Empty)
             ErrorProvider.Clear()
             IDTextBox.Select()
+            If Validates Then Leaving.CausesValidation = True
         End Sub
     End Class
 

@@ -80,9 +80,16 @@ Public Class FormTests
                    Click(Frm, "TsSave")
                    Assert.Equal("Mesa Nórdica|mesa-nordica|Mesa nórdica de roble|1|7|<b>Cabecera</b>|<p>Descripción</p>", Row("000123"))
 
+                   Frm.TxtNombreWeb.Select()
                    Click(Frm, "TsClear")
                    Assert.Equal({"", "", "", "False", ""}, {Frm.TxtCodigo.Text, Frm.TxtNombreWeb.Text, Frm.TxtLink.Text, Frm.ChkNoActualizar.Checked.ToString(), Frm.HtmlCabecera.HTMLValue})
+                   Assert.All({Frm.TxtNombre, Frm.TxtFamilia, Frm.TxtNombreFamilia, Frm.TxtSubFamilia, Frm.TxtNombreSubFamilia, Frm.TxtTipo, Frm.TxtNombreTipo, Frm.TxtMarca, Frm.TxtNombreMarca}, Sub(Box) Assert.Equal("", Box.Text))
+                   Assert.Same(Frm.TxtCodigo, Frm.ActiveControl)
                    Assert.False(Frm.HtmlCabecera.Enabled)
+                   Assert.True(Code(Frm, "124"))
+                   Assert.Equal("Silla", Frm.TxtNombre.Text)
+                   Frm.TxtLink.Select()
+                   Assert.Same(Frm.TxtLink, Frm.ActiveControl)
                    Assert.True(Code(Frm, "123"))
                    Assert.Equal({"Mesa Nórdica", "mesa-nordica", "Mesa nórdica de roble", "True", "7", "<b>Cabecera</b>", "<p>Descripción</p>"},
                                 {Frm.TxtNombreWeb.Text, Frm.TxtLink.Text, Frm.TxtMetaDescription.Text, Frm.ChkNoActualizar.Checked.ToString(), Frm.TxtPosicion.Value.ToString(), Frm.HtmlCabecera.HTMLValue, Frm.HtmlDescripción.HTMLValue})
