@@ -97,6 +97,7 @@ Module Program
                 Case "POST images/products/#"
                     Find("products", ids(0))
                     Dim image = ReadFilePart(req, "image")
+                    If Not IsPicture(image.Bytes) Then Throw New HttpError(500, "Unable to save this image: it is not a JPEG, PNG or GIF picture")
                     image.Product = ids(0)
                     Images(NextImage) = image
                     result = New XElement("image", Field("id", NextImage), Field("id_product", ids(0)))
@@ -276,6 +277,13 @@ Module Program
             End If
         Next
         Return result
+    End Function
+
+    ''' <summary>A JPEG, PNG or GIF file, judged by the signature bytes it starts with.</summary>
+    Function IsPicture(bytes As Byte()) As Boolean
+        Dim starts = Function(signature As Byte()) bytes.Length >= signature.Length AndAlso bytes.Take(signature.Length).SequenceEqual(signature)
+        Return starts(New Byte() {&HFF, &HD8, &HFF}) OrElse starts(New Byte() {&H89, &H50, &H4E, &H47, &HD, &HA, &H1A, &HA}) OrElse
+            starts(Encoding.ASCII.GetBytes("GIF87a")) OrElse starts(Encoding.ASCII.GetBytes("GIF89a"))
     End Function
 
     ''' <summary>A multipart/form-data file field, byte for byte (Latin-1 maps bytes 1:1).</summary>

@@ -14,8 +14,13 @@ Public Class SyncTests
                             "Articulos (ID, Nombre, Familia, SubFamilia, Tipo, Marca, CodBarras, PVP1, PVP2, TipoIva, Dto1, Dto2) VALUES ('000123', 'Mesa de roble', '000001', '000002', '000003', '000004', '8412345678905', 10, 10, 0, 10, 5)",
                             "WEB_ART (ID, Nombre, Link, MetaDescription, Cabecera, Descripcion, NoActualizar, Posicion) VALUES ('000123', 'Mesa Nórdica', 'mesa-nordica', 'Meta', '<b>Cab</b>', '<p>Desc</p>', 0, 0)",
                             "ArticulosAtributos VALUES ('000123', '000007')", "Existencias VALUES ('000123', 5)")
-        Sql(Db, "INSERT INTO EMP001.Imagenes (ID, Articulo, Titulo, Imagen) VALUES ('000001', '000123', 'Foto: mesa', @Imagen)", New SqlParameter("@Imagen", New Byte() {1, 2, 3}))
+        Sql(Db, "INSERT INTO EMP001.Imagenes (ID, Articulo, Titulo, Imagen) VALUES ('000001', '000123', 'Foto: mesa', @Imagen)", New SqlParameter("@Imagen", Picture(1)))
     End Sub
+
+    ''' <summary>Bytes the shop takes for a picture: the PNG signature, then Mark.</summary>
+    Private Shared Function Picture(Mark As Byte) As Byte()
+        Return New Byte() {&H89, &H50, &H4E, &H47, &HD, &HA, &H1A, &HA, Mark}
+    End Function
 
     Private Shared Function Sync() As List(Of Events)
         Dim Log As New List(Of Events)
@@ -120,7 +125,7 @@ Public Class SyncTests
         Sync()
         Dim Images = Function() String.Join(",", Remote("images/products/" & RemoteID()).Elements("declination").Select(Function(d) d.Attribute("id").Value))
         Dim First = Images()
-        Sql(Db, "UPDATE EMP001.Imagenes SET Imagen = @Imagen WHERE ID = '000001'", New SqlParameter("@Imagen", New Byte() {4, 5}))
+        Sql(Db, "UPDATE EMP001.Imagenes SET Imagen = @Imagen WHERE ID = '000001'", New SqlParameter("@Imagen", Picture(2)))
         Sync()
         Dim Second = Images()
         Assert.NotEqual(First, Second)
@@ -129,6 +134,25 @@ Public Class SyncTests
         Sync()
         Assert.Equal("", Images())
         Assert.Equal(0, CInt(Sql(Db, "SELECT COUNT(*) FROM EMP001.WEB_SyncImages")))
+    End Sub
+
+    <Fact>
+    Public Sub RefusedUpload_RemovesTheProductsShopImagesThatNoSyncRowKnows()
+        Sync()
+        Dim Images = Function() Remote("images/products/" & RemoteID()).Elements("declination").Select(Function(d) d.Attribute("id").Value).ToArray()
+        Dim Known = Images().Single()
+        Using Http = Client(), Form As New MultipartFormDataContent
+            Form.Add(New ByteArrayContent(Picture(3)), "image", "extra.png")
+            Assert.True(Http.PostAsync(Shop & "images/products/" & RemoteID(), Form).Result.IsSuccessStatusCode)
+        End Using
+        Assert.Equal(2, Images().Length)
+        Sql(Db, "INSERT INTO EMP001.Imagenes (ID, Articulo, Titulo, Imagen) VALUES ('000002', '000123', 'Texto', @Imagen)", New SqlParameter("@Imagen", New Byte() {1, 2, 3}))
+
+        Dim Log = Sync()
+        Assert.Contains(Log, Function(e) e.Severity = Severity.Warning AndAlso e.Message = "Error en el POST Images 000123/Texto de la API de prestashop: 500 Internal Server Error")
+        Assert.Contains(Log, Function(e) e.Modulo = "GetImageList")
+        Assert.DoesNotContain(Log, Function(e) e.Severity = Severity.Error)
+        Assert.Equal({Known}, Images())
     End Sub
 
     <Fact>
