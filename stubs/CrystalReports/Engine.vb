@@ -1,5 +1,5 @@
 ' Stand-in for the Crystal Reports engine library: only the exception that Model/IdLinkModel.vb
-' throws for a link id that is not a number, with its error id.
+' throws for a link id that is not a number. Nothing reads its error id.
 Namespace CrystalDecisions.CrystalReports.Engine
 
     Public Enum EngineExceptionErrorID
@@ -9,11 +9,8 @@ Namespace CrystalDecisions.CrystalReports.Engine
     Public Class InvalidArgumentException
         Inherits Exception
 
-        Public ReadOnly Property ErrorID As EngineExceptionErrorID
-
         Public Sub New(Message As String, ErrorID As EngineExceptionErrorID)
             MyBase.New(Message)
-            Me.ErrorID = ErrorID
         End Sub
     End Class
 

@@ -156,15 +156,13 @@ Namespace Mabo.WinForms
         Inherits System.Windows.Forms.ListView
         Public Property AllowRemove As Boolean
         Public Property AllowSort As Boolean
-        Private ReadOnly HeaderToolTips As New Dictionary(Of ColumnHeader, String)
-        Private ReadOnly SortDataTypes As New Dictionary(Of ColumnHeader, String)
 
+        ''' <summary>Not shown: the program's only list gives its headers no tool-tip text.</summary>
         Public Sub SetHeaderToolTip(Column As ColumnHeader, ToolTip As String)
-            HeaderToolTips(Column) = ToolTip
         End Sub
 
+        ''' <summary>Not kept: the program's only list does not sort (AllowSort is off).</summary>
         Public Sub SetSortDataType(Column As ColumnHeader, DataType As String)
-            SortDataTypes(Column) = DataType
         End Sub
     End Class
 

@@ -10,12 +10,10 @@ Namespace Mabo.Data
 
     ''' <summary>
     ''' One open SqlConnection. Failures are kept in LastErrorMsg and answered with Nothing or False.
-    ''' A command run while a transaction of this connection is pending joins that transaction.
     ''' </summary>
     Public Class CnnSQLServer
         Public ReadOnly Property Connection As SqlConnection
         Public Property LastErrorMsg As Exception
-        Private Pending As SqlTransaction
 
         Public Sub New(ConnectionString As String)
             Connection = New SqlConnection(ConnectionString)
@@ -23,13 +21,11 @@ Namespace Mabo.Data
         End Sub
 
         Public Function NewTransaction() As DbTransaction
-            Pending = Connection.BeginTransaction()
-            Return Pending
+            Return Connection.BeginTransaction()
         End Function
 
         Private Function CreateCommand(SQL As String, Transaction As DbTransaction, Parameters() As DbParameter) As SqlCommand
             Dim Cmd As New SqlCommand(SQL, Connection)
-            If Transaction Is Nothing AndAlso Pending IsNot Nothing AndAlso Pending.Connection IsNot Nothing Then Transaction = Pending
             Cmd.Transaction = Transaction
             If Parameters IsNot Nothing Then Cmd.Parameters.AddRange(Parameters)
             Return Cmd
@@ -153,8 +149,6 @@ Namespace MGS.Data.Common
         Private _ICONN As CnnSQLServer
         Private ReadOnly Values As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
 
-        Public Event SearchBegin(sender As Object, e As SearchEventArgs)
-
         <Browsable(False)>
         Public Property ICONN As CnnSQLServer
             Get
@@ -269,8 +263,8 @@ Namespace MGS.Data.Common
             Return True
         End Function
 
+        ''' <summary>Each table adds its filters, columns and relations to e here.</summary>
         Protected Overridable Sub OnSearchBegin(e As SearchEventArgs)
-            RaiseEvent SearchBegin(Me, e)
         End Sub
     End Class
 End Namespace

@@ -12,7 +12,6 @@ Namespace Mabo.Data
 
     Public Enum RelationType
         LeftRelation
-        InnerRelation
     End Enum
 
     ''' <summary>Value: the chosen item's text is compared; Criterea: its index.</summary>
@@ -30,13 +29,12 @@ Namespace Mabo.Data
         Public Property ResultType As DbContentType
     End Class
 
-    ''' <summary>A join from the parent's ParentField to this table's Field, with nested joins.</summary>
+    ''' <summary>A LEFT join (the one RelationType) from the parent's ParentField to this table's Field, with nested joins.</summary>
     Public Class SearchRelation
         Public Property Schema As String
         Public Property Table As String
         Public Property ParentField As String
         Public Property Field As String
-        Public Property Type As RelationType
         Public Property [Alias] As String
         Public Property Relations As SearchRelation()
 
@@ -45,13 +43,12 @@ Namespace Mabo.Data
             Me.Table = Table
             Me.ParentField = ParentField
             Me.Field = Field
-            Me.Type = Type
             Me.Alias = [Alias]
             Me.Relations = Relations
         End Sub
 
         Friend Function ToSQL(Parent As String) As String
-            Dim SQL = $" {If(Type = RelationType.LeftRelation, "LEFT", "INNER")} JOIN {Schema}.{Table} {[Alias]} ON {[Alias]}.{Field} = {Parent}.{ParentField}"
+            Dim SQL = $" LEFT JOIN {Schema}.{Table} {[Alias]} ON {[Alias]}.{Field} = {Parent}.{ParentField}"
             Return SQL & String.Concat(Relations.Select(Function(r) r.ToSQL([Alias])))
         End Function
     End Class

@@ -162,7 +162,7 @@ Namespace Mabo.Threading
             Bar.Value = Math.Min(PA.Value, Bar.Maximum)
         End Sub
 
-        ''' <summary>Shows the dialog (modal or not) and runs the job with Parameters; it closes when the job ends.</summary>
+        ''' <summary>Shows the dialog modally and runs the job with Parameters; it closes when the job ends.</summary>
         Public Sub Start(Info As String, Modal As Boolean, Parameters As Object)
             Text = Info
             LblInfo.Text = Info
@@ -179,7 +179,7 @@ Namespace Mabo.Threading
                                   Job.IsBackground = True
                                   Job.Start()
                               End Sub
-            If Modal Then ShowDialog() Else Show()
+            ShowDialog()
             If Failure IsNot Nothing Then MessageBox.Show(Failure.Message, Info, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Sub
     End Class

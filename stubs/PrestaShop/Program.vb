@@ -27,7 +27,7 @@ Module Program
     Dim Token As String = "YOUR_API_TOKEN"
 
     Class StoredImage
-        Public Product As Integer, ContentType As String, Bytes As Byte()
+        Public Product As Integer, Bytes As Byte()
     End Class
     Class HttpError
         Inherits Exception
@@ -82,7 +82,7 @@ Module Program
                 Case "POST products", "POST specific_prices"
                     result = Create(name, ReadRecord(req, name))
                     status = 201
-                Case "GET products/#", "GET specific_prices/#", "GET stock_availables/#"
+                Case "GET products/#", "GET specific_prices/#"
                     result = New XElement(Find(name, ids(0)))
                 Case "PUT products/#", "PUT specific_prices/#", "PUT stock_availables/#"
                     result = Update(name, ids(0), ReadRecord(req, name))
@@ -102,14 +102,10 @@ Module Program
                     Images(NextImage) = image
                     result = New XElement("image", Field("id", NextImage), Field("id_product", ids(0)))
                     NextImage += 1
-                Case "GET images/products/#/#", "DELETE images/products/#/#"
+                Case "DELETE images/products/#/#"
                     Dim image As StoredImage = Nothing
                     If Not Images.TryGetValue(ids(1), image) OrElse image.Product <> ids(0) Then
                         Throw New HttpError(404, $"Image {ids(1)} of product {ids(0)} not found")
-                    End If
-                    If req.HttpMethod = "GET" Then
-                        Send(ctx, 200, image.Bytes, image.ContentType)
-                        Return
                     End If
                     Images.Remove(ids(1))
                 Case Else
@@ -119,15 +115,15 @@ Module Program
             status = If(TypeOf ex Is HttpError, DirectCast(ex, HttpError).Status, 500)
             result = New XElement("errors", New XElement("error", Field("code", status), Field("message", ex.Message)))
         End Try
-        Send(ctx, status, If(result Is Nothing, Array.Empty(Of Byte)(), XmlBytes(result)), "text/xml; charset=utf-8")
+        Send(ctx, status, If(result Is Nothing, Array.Empty(Of Byte)(), XmlBytes(result)))
     End Sub
 
-    Sub Send(ctx As HttpListenerContext, status As Integer, body As Byte(), contentType As String)
+    Sub Send(ctx As HttpListenerContext, status As Integer, body As Byte())
         Console.WriteLine($"{ctx.Request.HttpMethod} {ctx.Request.RawUrl} -> {status}")
         Dim res = ctx.Response
         Try
             res.StatusCode = status
-            res.ContentType = contentType
+            res.ContentType = "text/xml; charset=utf-8"
             res.ContentLength64 = body.Length
             res.OutputStream.Write(body, 0, body.Length)
             res.Close()
@@ -255,7 +251,7 @@ Module Program
 
     ''' <summary>
     ''' filter[field]=[a|b] keeps records whose field is one of the values. Without display each
-    ''' record is a link; display=full gives whole records, display=[a,b] only those fields.
+    ''' record is a link; display=[a,b] gives only those fields.
     ''' </summary>
     Function List(name As String, query As Specialized.NameValueCollection) As XElement
         Dim display = query("display")
@@ -268,8 +264,6 @@ Module Program
             If display Is Nothing Then
                 result.Add(New XElement(ItemNames(name), New XAttribute("id", pair.Key),
                                         New XAttribute(XLink + "href", $"{BaseUrl}{name}/{pair.Key}")))
-            ElseIf display = "full" Then
-                result.Add(New XElement(rec))
             Else
                 result.Add(New XElement(ItemNames(name), From f In display.Trim("["c, "]"c).Split(","c)
                                                          Let e = rec.Elements().FirstOrDefault(Function(x) x.Name.LocalName = f.Trim())
@@ -297,9 +291,7 @@ Module Program
             Dim headEnd = part.IndexOf(vbCrLf & vbCrLf, StringComparison.Ordinal)
             If headEnd < 0 OrElse Not Regex.IsMatch(part.Substring(0, headEnd), $"[;\s]name=""?{field}""?(;|\s|$)", RegexOptions.IgnoreCase) Then Continue For
             If part.Length = headEnd + 4 Then Throw New HttpError(400, $"The field '{field}' is empty")
-            Dim type = Regex.Match(part.Substring(0, headEnd), "Content-Type:\s*([^\s;]+)", RegexOptions.IgnoreCase)
-            Return New StoredImage With {.Bytes = Encoding.Latin1.GetBytes(part.Substring(headEnd + 4)),
-                                         .ContentType = If(type.Success, type.Groups(1).Value, "application/octet-stream")}
+            Return New StoredImage With {.Bytes = Encoding.Latin1.GetBytes(part.Substring(headEnd + 4))}
         Next
         Throw New HttpError(400, $"No file field named '{field}' in the form")
     End Function

@@ -1,6 +1,6 @@
 ' Stand-in for Microsoft SQL Server, used to run the project here: turns the T-SQL that the project
-' and the host send into PostgreSQL statements (types, rowversion, bit, TOP, ISNULL, LIKE,
-' sp_rename, ALTER COLUMN ...). PostgreSQL does all the work.
+' and the host send into PostgreSQL statements (types, rowversion, bit, ISNULL, LIKE, sp_rename,
+' ALTER COLUMN ...). PostgreSQL does all the work.
 Imports System.Text
 
 ''' <summary>A T-SQL token. Kind: W word, S string, N number, P @param, O operator.</summary>
@@ -14,8 +14,6 @@ Public Class Tok
 End Class
 
 Public Class TSql
-    ' Statement starters, used to split a batch whose statements are not separated by ";".
-    Private Shared ReadOnly Starters As New HashSet(Of String) From {"CREATE", "INSERT"}
     Public Const RowVersionType As String = "public.tds_rowversion"
 
     Public Shared Function Tokenize(Sql As String) As List(Of Tok)
@@ -52,7 +50,7 @@ Public Class TSql
         Return R
     End Function
 
-    ''' <summary>Splits a batch into statements: at ";" and where a new statement visibly starts.</summary>
+    ''' <summary>Splits a batch into statements at ";".</summary>
     Public Shared Function Split(Toks As List(Of Tok)) As List(Of List(Of Tok))
         Dim R As New List(Of List(Of Tok)), Cur As New List(Of Tok), Depth = 0
         For Each T In Toks
@@ -62,7 +60,6 @@ Public Class TSql
                 If Cur.Count > 0 Then R.Add(Cur) : Cur = New List(Of Tok)
                 Continue For
             End If
-            If Depth = 0 AndAlso Cur.Count > 0 AndAlso T.Kind = "W"c AndAlso Starters.Contains(T.U) Then R.Add(Cur) : Cur = New List(Of Tok)
             Cur.Add(T)
         Next
         If Cur.Count > 0 Then R.Add(Cur)
@@ -74,14 +71,11 @@ Public Class TSql
         Dim A = Args.Replace(" ", "").ToUpperInvariant()
         Select Case Name.ToUpperInvariant()
             Case "NVARCHAR" : Return If(A = "(MAX)", "text", "varchar" & A)
-            Case "NTEXT" : Return "text"
             Case "VARBINARY" : Return "bytea"
             Case "ROWVERSION" : Return RowVersionType
             Case "BIT" : Return "smallint"                     ' int2 is kept for bit: it comes back as TDS bit
-            Case "SMALLINT", "INT" : Return "integer"
-            Case "BIGINT" : Return "bigint"
+            Case "INT" : Return "integer"
             Case "DECIMAL" : Return "numeric" & A
-            Case "FLOAT" : Return "double precision"
             Case "DATETIME" : Return "timestamp(3)"
         End Select
         Return Nothing
@@ -108,8 +102,7 @@ Public Class TSql
     ''' </summary>
     Public Shared Function Translate(S As List(Of Tok), Params As Dictionary(Of String, Integer)) As List(Of String)
         Dim R As New List(Of String)
-        Dim F = S(0).U, S2 = If(S.Count > 1, S(1).U, "")
-        If F = "SP_RENAME" Then                                             ' sp_rename 'table.column', 'name', 'COLUMN'
+        If S(0).U = "SP_RENAME" Then                                             ' sp_rename 'table.column', 'name', 'COLUMN'
             Dim A = S.Where(Function(T) T.Kind = "S"c).Select(Function(T) T.Text.Trim("'"c)).ToList(), Dot = A(0).LastIndexOf("."c)
             R.Add($"ALTER TABLE {A(0).Substring(0, Dot)} RENAME COLUMN {A(0).Substring(Dot + 1)} TO {A(1)}")
             Return R
@@ -123,7 +116,7 @@ Public Class TSql
             End If
         Next
 
-        Dim Sb As New StringBuilder, Depth = 0, Limit = "", After As New Dictionary(Of Integer, String)
+        Dim Sb As New StringBuilder, Depth = 0, After As New Dictionary(Of Integer, String)
         Dim PendingAfter As String = Nothing, RowVersion = False
         Dim Emit = Sub(Txt As String, Sp As Boolean)
                        If Sp AndAlso Sb.Length > 0 Then Sb.Append(" "c)
@@ -151,9 +144,6 @@ Public Class TSql
                 RowVersion = RowVersion OrElse Ty = RowVersionType
                 Emit(Ty, T.Sp)
                 K = E : Continue Do
-            ElseIf U = "TOP" Then
-                Limit = "LIMIT " & Nx.Text
-                K += 2 : Continue Do
             ElseIf U = "GETDATE" Then
                 Emit("CAST(clock_timestamp() AS timestamp(3))", T.Sp)
                 K = Close(S, K + 1) : Continue Do
@@ -177,8 +167,6 @@ Public Class TSql
             End If
             K += 1
         Loop
-        If Limit <> "" Then Emit(Limit, True)
-        If F = "DROP" AndAlso S2 = "DATABASE" Then Emit("WITH (FORCE)", True)
         R.Add(Sb.ToString())
         If RowVersion Then                                                  ' CREATE TABLE name (...)
             Dim Table = Raw(S, 2, S.FindIndex(Function(X) X.Text = "("))

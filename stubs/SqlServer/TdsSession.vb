@@ -17,7 +17,6 @@ Public Class TdsSession
     Private ReadOnly Out As New MemoryStream, W As BinaryWriter
     Private LastDone As Long = -1
     Private Shared ReadOnly Collation As Byte() = {&H9, &H4, &HD0, 0, &H34}     ' SQL_Latin1_General_CP1_CI_AS
-    Private Shared ReadOnly Epoch As New DateTime(1900, 1, 1)
 
     Sub New(C As TcpClient, PgConnection As String)
         Client = C : Net = C.GetStream() : PgBase = PgConnection : W = New BinaryWriter(Out)
@@ -249,9 +248,6 @@ Public Class TdsSession
             Select Case Rd.GetDataTypeOID(I)
                 Case 21 : K(I) = "b"c : W.Write(New Byte() {&H68, 1})
                 Case 23 : K(I) = "i"c : W.Write(New Byte() {&H26, 4})
-                Case 20 : K(I) = "l"c : W.Write(New Byte() {&H26, 8})
-                Case 701 : K(I) = "d"c : W.Write(New Byte() {&H6D, 8})
-                Case 1114 : K(I) = "t"c : W.Write(New Byte() {&H6F, 8})
                 Case 17 : K(I) = "B"c : W.Write(CByte(&HA5)) : W.Write(UShort.MaxValue)
                 Case 1700
                     K(I) = "m"c : Prec(I) = 38
@@ -284,15 +280,10 @@ Public Class TdsSession
         Select Case K
             Case "b"c : W.Write(CByte(1)) : W.Write(CByte(If(CBool(V), 1, 0)))
             Case "i"c : W.Write(CByte(4)) : W.Write(CInt(V))
-            Case "l"c : W.Write(CByte(8)) : W.Write(CLng(V))
-            Case "d"c : W.Write(CByte(8)) : W.Write(CDbl(V))
             Case "m"c
                 Dim D = SqlDecimal.ConvertToPrecScale(New SqlDecimal(CDec(V)), Prec, Scale)
                 W.Write(CByte(17)) : W.Write(CByte(If(D.IsPositive, 1, 0)))
                 For Each X In D.Data : W.Write(X) : Next
-            Case "t"c
-                Dim T = CDate(V)
-                W.Write(CByte(8)) : W.Write(CInt((T.Date - Epoch).TotalDays)) : W.Write(CUInt(Math.Min(25919999L, CLng(T.TimeOfDay.Ticks * 3 / 100000.0))))
             Case "B"c : Plp(CType(V, Byte()))
             Case Else
                 Dim B = Encoding.Unicode.GetBytes(Convert.ToString(V, CultureInfo.InvariantCulture))
@@ -325,13 +316,8 @@ Public Class TdsSession
         B = R.ReadBytes(R.ReadByte())
         If B.Length = 0 Then Return (DBNull.Value, NpgsqlDbType.Unknown)
         Select Case T
-            Case &H26                                                                ' INTN
-                If B.Length = 8 Then Return (BitConverter.ToInt64(B, 0), NpgsqlDbType.Bigint)
-                Return (BitConverter.ToInt32(B, 0), NpgsqlDbType.Integer)
+            Case &H26 : Return (BitConverter.ToInt32(B, 0), NpgsqlDbType.Integer)     ' INTN
             Case &H68 : Return (CShort(B(0)), NpgsqlDbType.Smallint)                 ' BITN
-            Case &H6D : Return (BitConverter.ToDouble(B, 0), NpgsqlDbType.Double)   ' FLTN
-            Case &H6F                                                                ' DATETIMN
-                Return (Epoch.AddDays(BitConverter.ToInt32(B, 0)).AddTicks(CLng(BitConverter.ToUInt32(B, 4) * 100000.0 / 3)), NpgsqlDbType.Timestamp)
             Case Else                                                                ' NUMERICN: sign, then the value
                 Array.Resize(B, 17)
                 Return (New Decimal(BitConverter.ToInt32(B, 1), BitConverter.ToInt32(B, 5), BitConverter.ToInt32(B, 9), B(0) = 0, Info(2)), NpgsqlDbType.Numeric)

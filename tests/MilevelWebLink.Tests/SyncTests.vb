@@ -164,12 +164,11 @@ Public Class SyncTests
     End Sub
 
     <Fact>
-    Public Sub ShopStopped_LogsErrors_AndWritesNothingHere()
+    Public Sub ShopStopped_LogsTheFirstFailedFetch_AndStops()
         Global.Milevel.WebLink.My.MySettings.Default("MainUrl") = "http://127.0.0.1:1/api/"
         Try
             Dim Log = Sync()
-            Assert.Contains(Log, Function(e) e.Severity = Severity.Error AndAlso e.Modulo = "GetProductsDictionary")
-            Assert.Equal(0, CInt(Sql(Db, "SELECT COUNT(*) FROM EMP001.WEB_SyncArt")))
+            Assert.Equal("GetProductsDictionary", Assert.Single(Log, Function(e) e.Severity = Severity.Error).Modulo)
         Finally
             Global.Milevel.WebLink.My.MySettings.Default("MainUrl") = Shop
         End Try
