@@ -3,8 +3,7 @@ Public Class CheckedToolStripSplitButton : Inherits ToolStripSplitButton
 
     <DebuggerStepThrough>
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
-        MyBase.OnPaint(e)
-
+        ' The checked look is painted first, so the base paint draws the image and text over it.
         If Me.Checked Then
             ' Only the button part is shaded; the drop-down arrow part keeps its normal look.
             Dim rc As Rectangle = Me.ButtonBounds
@@ -14,8 +13,12 @@ Public Class CheckedToolStripSplitButton : Inherits ToolStripSplitButton
             ' DrawRectangle draws one pixel past Height, so shrinking keeps the bottom border
             ' inside the button part.
             rc.Height -= 1
-            e.Graphics.DrawRectangle(New Pen(ProfessionalColors.ButtonSelectedHighlightBorder), rc)
+            Using pen As New Pen(ProfessionalColors.ButtonSelectedHighlightBorder)
+                e.Graphics.DrawRectangle(pen, rc)
+            End Using
         End If
+
+        MyBase.OnPaint(e)
     End Sub
 
     Property Checked As Boolean

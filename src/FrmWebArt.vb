@@ -234,7 +234,7 @@ Public Class FrmWebArt
          Using mso = New System.IO.MemoryStream
             Using image = System.Drawing.Image.FromStream(ms)
                image.Save(mso, System.Drawing.Imaging.ImageFormat.Jpeg)
-               Return Convert.ToBase64String(mso.GetBuffer)
+               Return Convert.ToBase64String(mso.ToArray)
             End Using
          End Using
       End Using

@@ -124,11 +124,11 @@ Public Class HtmlEditor
     End Sub
 
     Private Sub TsFontSelector_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Me.Wysiwyg.Formatting.ChangeFontName(Me.TsFontSelector.Text)
+        Me.Wysiwyg.Formatting.ChangeFontName(Me.TsFontSelector.SelectedItem)
     End Sub
 
     Private Sub TsFontSize_Changed(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Me.Wysiwyg.Formatting.ChangeFontSize(Me.TsFontSize.Text)
+        Me.Wysiwyg.Formatting.ChangeFontSize(Me.TsFontSize.SelectedItem)
     End Sub
 
     Private Sub TsSizeUp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TsSizeUp.Click

@@ -60,6 +60,14 @@ Public Class LinkData
     End Function
 
     ''' <summary>
+    ''' Escapes a text for a JSON string: backslashes first, then double quotes, line breaks and
+    ''' tabs, so the text stays inside its string.
+    ''' </summary>
+    Private Shared Function EscapeText(Value As String) As String
+        Return Value.Replace("\", "\\").Replace("""", "\""").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace(vbTab, "\t")
+    End Function
+
+    ''' <summary>
     ''' Builds a delete request carrying only the key, the reference and "borrado":1. The
     ''' reference goes in as given; ClearZeros is not applied here.
     ''' </summary>
@@ -85,12 +93,11 @@ Public Class LinkData
         ' A position of 0 is sent as 1; any other value is sent unchanged.
         If Posicion IsNot Nothing Then Sb.Add(String.Format("""posicion"":{0}", If(Posicion = 0, 1, Posicion)))
         If id_familia IsNot Nothing Then Sb.Add(String.Format("""id_familia"":""{0}""", ClearZeros(id_familia)))
-        If titulo IsNot Nothing Then Sb.Add(String.Format("""titulo"":""{0}""", titulo))
-        ' Double quotes are escaped as \" so the text stays inside its JSON string. The same
-        ' is done for caracteristicas and descripcion.
-        If cabecera IsNot Nothing Then Sb.Add(String.Format("""cabecera"":""{0}""", cabecera.Replace("""", "\""")))
-        If caracteristicas IsNot Nothing Then Sb.Add(String.Format("""caracteristicas"":""{0}""", caracteristicas.Replace("""", "\""")))
-        If descripcion IsNot Nothing Then Sb.Add(String.Format("""descripcion"":""{0}""", descripcion.Replace("""", "\""")))
+        ' The texts are escaped so each stays inside its JSON string.
+        If titulo IsNot Nothing Then Sb.Add(String.Format("""titulo"":""{0}""", EscapeText(titulo)))
+        If cabecera IsNot Nothing Then Sb.Add(String.Format("""cabecera"":""{0}""", EscapeText(cabecera)))
+        If caracteristicas IsNot Nothing Then Sb.Add(String.Format("""caracteristicas"":""{0}""", EscapeText(caracteristicas)))
+        If descripcion IsNot Nothing Then Sb.Add(String.Format("""descripcion"":""{0}""", EscapeText(descripcion)))
         If foto1 IsNot Nothing Then Sb.Add(String.Format("""foto1"":""{0}""", foto1))
         If foto2 IsNot Nothing Then Sb.Add(String.Format("""foto2"":""{0}""", foto2))
         If foto3 IsNot Nothing Then Sb.Add(String.Format("""foto3"":""{0}""", foto3))

@@ -2,7 +2,10 @@ Public Class Proba
 
     Private Sub Proba_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         WebBrowser1.Navigate("About:Blank")
+    End Sub
 
+    ' Navigate returns before the page is loaded, so design mode is switched on once it is.
+    Private Sub WebBrowser1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
         Dim oDoc = New Object()
         oDoc = WebBrowser1.ActiveXInstance
         oDoc.document.designmode = "On"

@@ -642,7 +642,9 @@ Namespace Utils
                             ' Group 0 maps to IdPrice1 and group 4 to IdPrice2, matching the Grupo
                             ' values written by ProductMapper. Every other group is queued for
                             ' deletion. Where a product has several prices in one group, only the
-                            ' last id listed is kept.
+                            ' last id listed is kept. Prices of products not in the dictionary, such
+                            ' as shop-wide ones (product 0), are left alone.
+                            If Not Products.ContainsKey(prod.Producto) Then Continue For
                             If prod.Grupo = 0 Then
                                 Products(prod.Producto).IdPrice1 = prod.ID
                             ElseIf prod.Grupo = 4 Then

@@ -186,8 +186,9 @@ Module Program
             Dim v = Value(rec, f)
             If v IsNot Nothing AndAlso Not Integer.TryParse(v, 0) Then Throw New HttpError(400, $"{f} must be a whole number, not '{v}'")
         Next
+        ' A specific price of product 0 is shop-wide: it applies to every product.
         Dim product = Value(rec, "id_product")
-        If name <> "products" AndAlso (product Is Nothing OrElse Not Store("products").ContainsKey(Integer.Parse(product))) Then
+        If name <> "products" AndAlso Not (name = "specific_prices" AndAlso product = "0") AndAlso (product Is Nothing OrElse Not Store("products").ContainsKey(Integer.Parse(product))) Then
             Throw New HttpError(400, $"id_product '{product}' is not a known product")
         End If
     End Sub

@@ -86,10 +86,11 @@ Public Class SyncTests
     End Sub
 
     <Fact>
-    Public Sub ChangedArticle_IsUpdatedWithItsPrices_PricesOfOtherGroupsAreDeleted()
+    Public Sub ChangedArticle_IsUpdatedWithItsPrices_PricesOfOtherGroupsAreDeleted_ShopWidePricesStay()
         Sync()
         Dim Product = RemoteID()
         Post("specific_prices", $"<prestashop><specific_price><id_product>{Product}</id_product><id_group>3</id_group><reduction>0.5</reduction></specific_price></prestashop>")
+        Post("specific_prices", "<prestashop><specific_price><id_product>0</id_product><id_group>0</id_group><reduction>0.3</reduction></specific_price></prestashop>")
         Sql(Db, "UPDATE EMP001.WEB_ART SET Nombre = 'Mesa Escandinava' WHERE ID = '000123'")
         Sql(Db, "UPDATE EMP001.Articulos SET Dto1 = 20 WHERE ID = '000123'")
 
@@ -97,6 +98,7 @@ Public Class SyncTests
         Assert.Equal(Product, RemoteID())
         Assert.Equal("Mesa Escandinava", Remote("products/" & Product).Element("name").Value)
         Assert.Equal("0=0.2,4=0.05", Prices(Product))
+        Assert.Equal("0=0.3", Prices(0))
     End Sub
 
     <Fact>
