@@ -180,7 +180,7 @@ Public Class FrmWebArt
       ErrorProvider.SetError(TxtLink, Nothing)
    End Sub
 
-   Private Sub TsSincronzar_Click(sender As Object, e As EventArgs) Handles TsSincronizar.Click
+   Private Sub TsSincronizar_Click(sender As Object, e As EventArgs) Handles TsSincronizar.Click
 
       Dim result As DialogResult = MessageBox.Show(
          "El proceso de actualización es JODIDA Y PULEÑETERAMENTE LENTO." & vbNewLine &

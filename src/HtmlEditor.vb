@@ -40,16 +40,16 @@ Public Class HtmlEditor
 
         'Agregamos el menu de colores
         'Colores de Fondo
-        Dim Menu As New System.Windows.Forms.ToolStripControlHost(Me.BackColorSelector)
+        Dim ColorHost As New System.Windows.Forms.ToolStripControlHost(Me.BackColorSelector)
         ' A ToolStripControlHost lets the ColorMenu control appear inside a ToolStripDropDown.
-        Dim Menu2 As New System.Windows.Forms.ToolStripDropDown
-        Menu2.Items.Add(Menu)
-        Me.TsColorFondo.DropDown = Menu2
+        Dim ColorDropDown As New System.Windows.Forms.ToolStripDropDown
+        ColorDropDown.Items.Add(ColorHost)
+        Me.TsColorFondo.DropDown = ColorDropDown
         'Colores de texto
-        Menu = New System.Windows.Forms.ToolStripControlHost(Me.ForeColorSelector)
-        Menu2 = New System.Windows.Forms.ToolStripDropDown
-        Menu2.Items.Add(Menu)
-        Me.TsColorTexto.DropDown = Menu2
+        ColorHost = New System.Windows.Forms.ToolStripControlHost(Me.ForeColorSelector)
+        ColorDropDown = New System.Windows.Forms.ToolStripDropDown
+        ColorDropDown.Items.Add(ColorHost)
+        Me.TsColorTexto.DropDown = ColorDropDown
     End Sub
 
     Public Property HTMLValue() As String

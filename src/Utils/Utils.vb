@@ -131,20 +131,20 @@ Namespace Utils
                 PA.UpdateInfo("Recuperando Configuración de tarifas...")
                 ' These record whether tariffs 01 and 02 include VAT. Failing to read either ends
                 ' the sync before any article is written.
-                Dim SharedTarifas As Boolean
-                Dim SharedTarifas2 As Boolean
+                Dim ConIva1 As Boolean
+                Dim ConIva2 As Boolean
                 Using TarTarifas As New MGS.Data.Maestros.Articulos.Tarifas()
                     If TarTarifas.Read("01") = False Then
                         Events.Add(New Model.Events(Severity.Error, $"Error recuperando la configuración de la tarifa 01: {TarTarifas.ICONN.LastErrorMsg.Message}", NameOf(WebSync)))
                         Exit Sub
                     Else
-                        SharedTarifas = TarTarifas.IvaIncluido
+                        ConIva1 = TarTarifas.IvaIncluido
                     End If
                     If TarTarifas.Read("02") = False Then
                         Events.Add(New Model.Events(Severity.Error, $"Error recuperando la configuración de la tarifa 02: {TarTarifas.ICONN.LastErrorMsg.Message}", NameOf(WebSync)))
                         Exit Sub
                     Else
-                        SharedTarifas2 = TarTarifas.IvaIncluido
+                        ConIva2 = TarTarifas.IvaIncluido
                     End If
 
                 End Using
@@ -177,7 +177,7 @@ Namespace Utils
                     If PosRegistro Mod 5 = 0 Then
                         PA.UpdateProgress(PosRegistro)
                     End If
-                    ProductMapper(Events, ProductDictionary, DrTarget, SharedTarifas, SharedTarifas2)
+                    ProductMapper(Events, ProductDictionary, DrTarget, ConIva1, ConIva2)
                 Next
 
                 'BORRAR LOS ARTCIULOS HUERFANOS
@@ -634,8 +634,8 @@ Namespace Utils
                     Events.Add(New Events("Deserializando respuesta", NameOf(GetPricesDictionary)))
 
                     Dim Serializer As New XmlSerializer(GetType(PrestaShopPrices))
-                    Dim ResponseDtring As String = Await Response.Content.ReadAsStringAsync
-                    Using Strm As New MemoryStream(Encoding.UTF8.GetBytes(ResponseDtring))
+                    Dim ResponseString As String = Await Response.Content.ReadAsStringAsync
+                    Using Strm As New MemoryStream(Encoding.UTF8.GetBytes(ResponseString))
                         Strm.Position = 0
                         Dim Productos As PrestaShopPrices = Serializer.Deserialize(Strm)
                         For Each prod As SpecificPrice In Productos.Prices
@@ -677,8 +677,8 @@ Namespace Utils
                     Events.Add(New Events("Deserializando respuesta", NameOf(GetStockDictionary)))
 
                     Dim Serializer As New XmlSerializer(GetType(PrestaShopStocks))
-                    Dim ResponseDtring As String = Await Response.Content.ReadAsStringAsync
-                    Using Strm As New MemoryStream(Encoding.UTF8.GetBytes(ResponseDtring))
+                    Dim ResponseString As String = Await Response.Content.ReadAsStringAsync
+                    Using Strm As New MemoryStream(Encoding.UTF8.GetBytes(ResponseString))
                         Strm.Position = 0
                         Dim Productos As PrestaShopStocks = Serializer.Deserialize(Strm)
                         For Each prod As StockAvailable In Productos.Existencias
@@ -709,8 +709,8 @@ Namespace Utils
                         Return Nothing
                     End If
 
-                    Dim ResponseDtring As String = Await Response.Content.ReadAsStringAsync
-                    Using Strm As New MemoryStream(Encoding.UTF8.GetBytes(ResponseDtring))
+                    Dim ResponseString As String = Await Response.Content.ReadAsStringAsync
+                    Using Strm As New MemoryStream(Encoding.UTF8.GetBytes(ResponseString))
                         Strm.Position = 0
                         Dim xDoc As XDocument = XDocument.Load(Strm)
                         Dim xImageNode As XElement
@@ -789,9 +789,9 @@ Namespace Utils
                 Events.Add(New Events($"Insertando imagen {Articulo}/{IdImage} en PrestaShop", NameOf(InsertImage)))
                 Using Client As HttpClient = CreateRequest()
                     Using Content As MultipartFormDataContent = New MultipartFormDataContent()
-                        Dim ImageContent2 As New ByteArrayContent(ImageContent)
-                        ImageContent2.Headers.ContentType = New MediaTypeHeaderValue("image/jpeg")
-                        Content.Add(ImageContent2, "image", Mabo.IO.Path.Path.ClearPath(title) & ".jpg")
+                        Dim ImagePart As New ByteArrayContent(ImageContent)
+                        ImagePart.Headers.ContentType = New MediaTypeHeaderValue("image/jpeg")
+                        Content.Add(ImagePart, "image", Mabo.IO.Path.Path.ClearPath(title) & ".jpg")
                         Dim Response As HttpResponseMessage = Await Client.PostAsync(MainUrl & ApiImages & RemoteProduct.ToString, Content)
                         If Not Response.IsSuccessStatusCode Then
                             TryAddException(Events, Response, $"Error en el POST Images {Articulo}/{title} de la API de prestashop", Severity.Warning, NameOf(InsertImage))
