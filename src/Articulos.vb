@@ -45,7 +45,7 @@ Public Class Articulos
             Return Me.Item("Familia")
         End Get
         Set(value As String)
-            Me.Item("Familia") = CStr(value)
+            Me.Item("Familia") = value
         End Set
     End Property
 
@@ -56,7 +56,7 @@ Public Class Articulos
             Return Me.Item("Cabecera")
         End Get
         Set(value As String)
-            Me.Item("Cabecera") = CStr(value)
+            Me.Item("Cabecera") = value
         End Set
     End Property
 
@@ -67,7 +67,7 @@ Public Class Articulos
             Return Me.Item("Descripcion")
         End Get
         Set(value As String)
-            Me.Item("Descripcion") = CStr(value)
+            Me.Item("Descripcion") = value
         End Set
     End Property
 
@@ -78,7 +78,7 @@ Public Class Articulos
             Return Me.Item("Caracteristicas")
         End Get
         Set(value As String)
-            Me.Item("Caracteristicas") = CStr(value)
+            Me.Item("Caracteristicas") = value
         End Set
     End Property
 
@@ -89,7 +89,7 @@ Public Class Articulos
             Return Me.Item("Nombre")
         End Get
         Set(value As String)
-            Me.Item("Nombre") = CStr(value)
+            Me.Item("Nombre") = value
         End Set
     End Property
 
@@ -100,7 +100,7 @@ Public Class Articulos
             Return Me.Item("Posicion")
         End Get
         Set(value As Integer)
-            Me.Item("Posicion") = CInt(value)
+            Me.Item("Posicion") = value
         End Set
     End Property
 

@@ -54,9 +54,7 @@ Public Class HtmlEditor
 
     Public Property HTMLValue() As String
         Get
-            Dim html As String
-            html = Me.Wysiwyg.BodyHtml
-            Return html
+            Return Me.Wysiwyg.BodyHtml
         End Get
         Set(ByVal value As String)
             ' Clear disables the control, so setting a value enables it again.

@@ -6,16 +6,14 @@ Public Class Proba
 
     ' Navigate returns before the page is loaded, so design mode is switched on once it is.
     Private Sub WebBrowser1_DocumentCompleted(sender As Object, e As WebBrowserDocumentCompletedEventArgs) Handles WebBrowser1.DocumentCompleted
-        Dim oDoc = New Object()
-        oDoc = WebBrowser1.ActiveXInstance
+        Dim oDoc = WebBrowser1.ActiveXInstance
         oDoc.document.designmode = "On"
 
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        Dim oDoc = New Object()
-        oDoc = WebBrowser1.ActiveXInstance
+        Dim oDoc = WebBrowser1.ActiveXInstance
         ' Design mode is switched off while the text is written and on again afterwards.
         oDoc.document.designmode = "Off"
 

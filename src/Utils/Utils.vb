@@ -401,8 +401,7 @@ Namespace Utils
                 Dim Atributos As String() =
                     CurrentConection.ExecuteReadToArray($"SELECT Atributo FROM EMP{CurrentEmpresa.ID}.ArticulosAtributos A WHERE Articulo = @Articulo", New SqlClient.SqlParameter("@Articulo", Row("ID").ToString))
                 For i As Integer = 0 To Atributos.Length - 1
-                    Dim Atributo As String = Atributos(i)
-                    Prod.Associations.Categories.Add(Atributo)
+                    Prod.Associations.Categories.Add(Atributos(i))
                 Next
                 Dim PrestProd As New PrestashopProduct(Prod)
                 Dim Content As String
@@ -601,8 +600,7 @@ Namespace Utils
 
                     Events.Add(New Events("Deserializando respuesta", NameOf(GetProductsDictionary)))
                     Dim Serializer As New XmlSerializer(GetType(PrestashopProductsResponse))
-                    Dim TextEncoding = Encoding.UTF8
-                    Using Strm As New MemoryStream(TextEncoding.GetBytes(Await Response.Content.ReadAsStringAsync()))
+                    Using Strm As New MemoryStream(Encoding.UTF8.GetBytes(Await Response.Content.ReadAsStringAsync()))
                         Strm.Position = 0
                         Dim Productos As PrestashopProductsResponse = Serializer.Deserialize(Strm)
                         For Each prod As ProductSummary In Productos.Products.ProductList
