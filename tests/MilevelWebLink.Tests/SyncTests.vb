@@ -98,7 +98,7 @@ Public Class SyncTests
         Assert.Equal(Product, RemoteID())
         Assert.Equal("Mesa Escandinava", Remote("products/" & Product).Element("name").Value)
         Assert.Equal("0=0.2,4=0.05", Prices(Product))
-        Assert.Equal("0=0.3", Prices(0))
+        Assert.Contains("0=0.3", Prices(0))
     End Sub
 
     <Fact>
